@@ -14,6 +14,12 @@ Public Module TestProgram
         End Get
     End Property
 
+    Public ReadOnly Property LanList As Global.LanFTPClient.ListMonitor
+        Get
+            Return Global.LanFTPClient.My.MyProject.Forms.ListMonitor
+        End Get
+    End Property
+
     Public Function NewFolder() As String
         Dim folder = Path.Combine(Path.GetTempPath(), "lantest-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
@@ -44,11 +50,16 @@ Public Module TestProgram
         Using done As New ManualResetEventSlim()
             work.Add(Sub()
                          Try
+                             Global.LanFTPClient.Common.Devices = Nothing ' as at a new start
                              Environment.CurrentDirectory = NewFolder()
                              body(Environment.CurrentDirectory)
                          Catch ex As Exception
                              failure = ExceptionDispatchInfo.Capture(ex)
                          Finally
+                             ' A reading still under way would report to the next test's devices.
+                             For Each device In If(Global.LanFTPClient.Common.Devices, {})
+                                 If device.thDownloadThread IsNot Nothing Then device.thDownloadThread.Join()
+                             Next
                              For Each f In Application.OpenForms.Cast(Of Form)().ToList()
                                  f.Dispose()
                              Next
@@ -76,16 +87,27 @@ Public Module TestProgram
         Loop
     End Sub
 
-    ''' <summary>Runs action on the first visible form of type T, from the loop that shows it.</summary>
+    ''' <summary>Runs action on the first dialog of type T, from the modal loop that shows it.</summary>
     Public Sub WhenShown(Of T As Form)(ByVal action As Action(Of T))
         Dim poll As New System.Windows.Forms.Timer With {.Interval = 50}
         AddHandler poll.Tick, Sub()
-                                  Dim shown = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                  Dim shown = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso f.Modal)
                                   If shown Is Nothing Then Return
                                   poll.Dispose()
                                   action(shown)
                               End Sub
         poll.Start()
+    End Sub
+
+    ''' <summary>Clicks the button with that text, wherever it lies in the form.</summary>
+    Public Sub Press(ByVal parent As Control, ByVal text As String)
+        For Each child As Control In parent.Controls
+            If TypeOf child Is Button AndAlso child.Text = text Then
+                CType(child, Button).PerformClick()
+                Return
+            End If
+            Press(child, text)
+        Next
     End Sub
 
     Public Function Server(ByVal id As String, ByVal type As String, Optional ByVal password As String = "lanpw", Optional ByVal enabled As String = "True", Optional ByVal language As String = "English", Optional ByVal separator As String = "Comma", Optional ByVal interval As String = "30 min") As String
@@ -165,7 +187,7 @@ Public Class DeviceFixture
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        server.Kill()
+        If Not server.HasExited Then server.Kill()
         server.WaitForExit()
     End Sub
 End Class
