@@ -45,11 +45,9 @@ Public Class ListMonitor
                     If objDevice.strType = "LAN-Gateway" Then
                         Dim LanMonitor As New Monitor
                         objDevice.thMonitorThread = New System.Threading.Thread(AddressOf LanMonitor.appRunning)
-                        objDevice.thMonitorThread.Start()
                     Else
                         Dim LanServerMonitor As New ServerMonitor
                         objDevice.thMonitorThread = New System.Threading.Thread(AddressOf LanServerMonitor.appRunning)
-                        objDevice.thMonitorThread.Start()
                     End If
                 Else
                     For Each Form1 As System.Windows.Forms.Form In My.Application.OpenForms
@@ -65,6 +63,9 @@ Public Class ListMonitor
                 End If
                 objDevice.blnReadingIsActive = Not objDevice.blnReadingIsActive
                 UpdateDeviceFromID(objDevice)
+                ' The window's thread binds its handle to this device, so it starts only once Devices holds
+                ' the new state; started before, the copy written back here could undo that binding.
+                If objDevice.blnReadingIsActive Then objDevice.thMonitorThread.Start()
             End If
             Cursor = System.Windows.Forms.Cursors.Default
         End If
