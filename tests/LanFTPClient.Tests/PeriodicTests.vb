@@ -16,7 +16,7 @@ Public Class PeriodicTests
 
     Private Sub ReadAgain(ByVal form As Global.LanFTPClient.MainForm, ByVal row As Integer)
         WaitFor(Function() CStr(Cell(row, form.Col11Status)) = "OK")
-        form.DataGridView1(form.Col11Status.Name, row).Value = ""
+        form.DataGridView1(form.Col11Status.Name, row).Value = Nothing
         device.Holds("exp00ukc.csv", LOG)
     End Sub
 
@@ -34,8 +34,7 @@ Public Class PeriodicTests
                        Assert.True(form.Timer1.Enabled)
                        ReadAgain(form, 0)
                        Minutes(form, 29)
-                       Application.DoEvents()
-                       Assert.Single(Directory.GetFiles(device.Files))
+                       Assert.Null(Cell(0, form.Col11Status))
                        Minutes(form, 1)
                        ReadAgain(form, 0)
                        Assert.Null(Cell(1, form.Col11Status))
@@ -55,12 +54,12 @@ Public Class PeriodicTests
                        device.Holds()
                        Dim form = StartMain()
                        form.btnStartStop.PerformClick()
+                       WaitFor(Function() CStr(Cell(1, form.Col11Status)) = "Reading error ...")
                        Minutes(form, 20)
                        ClickCell(form.DataGridView1, form.Col1En.Index, 0)
                        device.Holds("exp00ukc.csv", LOG)
                        Minutes(form, 59)
-                       Application.DoEvents()
-                       Assert.Single(Directory.GetFiles(device.Files))
+                       Assert.Null(Cell(0, form.Col11Status))
                        Minutes(form, 1)
                        ReadAgain(form, 0)
                    End Sub)

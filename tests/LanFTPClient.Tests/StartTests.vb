@@ -2,20 +2,28 @@
 Public Class StartTests
 
     <Fact>
-    Public Sub Start_ShowsTheServersOfLansCfg()
+    Public Sub Start_MyApplicationShowsMainFormWithTheServersOfLansCfg()
         RunProgram(Sub(folder)
                        WriteConfig("/data/lans", Server("GW1", "LAN-Gateway"),
                                    Server("S10", "Lan Server 2010", enabled:="False", language:="Deutsch", separator:="Dot", interval:="24 hour"))
-                       Dim form = StartMain()
+                       Dim shown As New List(Of Object)
+                       Dim poll As New System.Windows.Forms.Timer With {.Interval = 50}
+                       AddHandler poll.Tick, Sub()
+                                                 Dim form = Main
+                                                 If Not form.Visible Then Return
+                                                 poll.Dispose()
+                                                 shown.AddRange({form.Text.StartsWith("LAN TOOL "), form.lblLocalDir.Text, form.DataGridView1.RowCount, form.btnFileDownload.Enabled})
+                                                 For row = 0 To form.DataGridView1.RowCount - 1
+                                                     shown.AddRange({Cell(row, form.Col2ID), Cell(row, form.Col3Addr), Cell(row, form.Col5Descr), Cell(row, form.Col13Interval), Cell(row, form.Col4Type), Cell(row, form.Col9Langue), Cell(row, form.Col10SepDec), Cell(row, form.Col1En)})
+                                                 Next
+                                                 form.Close()
+                                             End Sub
+                       poll.Start()
+                       Global.LanFTPClient.My.MyProject.Application.Run({})
 
-                       Assert.StartsWith("LAN TOOL ", form.Text)
-                       Assert.Equal("/data/lans", form.lblLocalDir.Text)
-                       Assert.Equal(2, form.DataGridView1.RowCount)
-                       Assert.Equal({"GW1", "127.0.0.1", "GW1 desc", "30 min", "LAN-Gateway", "English", "Comma"},
-                                    {Cell(0, form.Col2ID), Cell(0, form.Col3Addr), Cell(0, form.Col5Descr), Cell(0, form.Col13Interval), Cell(0, form.Col4Type), Cell(0, form.Col9Langue), Cell(0, form.Col10SepDec)})
-                       Assert.Equal({"S10", "24 hour", "Lan Server 2010", "Deutsch", "Dot", "False"},
-                                    {Cell(1, form.Col2ID), Cell(1, form.Col13Interval), Cell(1, form.Col4Type), Cell(1, form.Col9Langue), Cell(1, form.Col10SepDec), Cell(1, form.Col1En)})
-                       Assert.True(form.btnFileDownload.Enabled)
+                       Assert.Equal(New Object() {True, "/data/lans", 2, True,
+                                                  "GW1", "127.0.0.1", "GW1 desc", "30 min", "LAN-Gateway", "English", "Comma", "True",
+                                                  "S10", "127.0.0.1", "S10 desc", "24 hour", "Lan Server 2010", "Deutsch", "Dot", "False"}, shown)
                    End Sub)
     End Sub
 
