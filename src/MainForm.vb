@@ -334,7 +334,7 @@ Public Class MainForm
                         ElseIf appo = "Password" Then
                             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(Col8Pw.Name).Value = myXmlReader.Value
                         ElseIf appo = "Enabled" Then
-                            DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(Col1En.Name).Value = myXmlReader.Value
+                            DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(Col1En.Name).Value = CBool(myXmlReader.Value)
                         ElseIf appo = "Description" Then
                             DataGridView1.Rows(DataGridView1.Rows.Count - 1).Cells(Col5Descr.Name).Value = myXmlReader.Value
                         ElseIf appo = "LastValidDownload" Then

@@ -22,8 +22,8 @@ Public Class StartTests
                        Global.LanFTPClient.My.MyProject.Application.Run({})
 
                        Assert.Equal(New Object() {True, "/data/lans", 2, True,
-                                                  "GW1", "127.0.0.1", "GW1 desc", "30 min", "LAN-Gateway", "English", "Comma", "True",
-                                                  "S10", "127.0.0.1", "S10 desc", "24 hour", "Lan Server 2010", "Deutsch", "Dot", "False"}, shown)
+                                                  "GW1", "127.0.0.1", "GW1 desc", "30 min", "LAN-Gateway", "English", "Comma", True,
+                                                  "S10", "127.0.0.1", "S10 desc", "24 hour", "Lan Server 2010", "Deutsch", "Dot", False}, shown)
                    End Sub)
     End Sub
 
