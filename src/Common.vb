@@ -428,7 +428,7 @@ Module Common
                 tmsInterval = System.TimeSpan.Parse("8:0:0")
             Case My.Resources.str24ore
                 intNumbOfStep = 1440
-                tmsInterval = System.TimeSpan.Parse("24:0:0")
+                tmsInterval = System.TimeSpan.Parse("1.0:0:0")
         End Select
     End Sub
 

@@ -57,43 +57,44 @@ Public Class MainForm
     Function putNowToString() As String
         Dim NowStr As String = ""
         Dim appoStr As String = ""
+        Dim dteNow As DateTime = Now
 
-        appoStr = Now.Year.ToString
+        appoStr = dteNow.Year.ToString
         If appoStr.Length > 2 Then
             NowStr = appoStr.Substring(2)
         Else
             NowStr = appoStr
         End If
 
-        appoStr = Now.Month.ToString
+        appoStr = dteNow.Month.ToString
         If appoStr.Length < 2 Then
             NowStr += "0" + appoStr
         Else
             NowStr += appoStr
         End If
 
-        appoStr = Now.Day.ToString
+        appoStr = dteNow.Day.ToString
         If appoStr.Length < 2 Then
             NowStr += "0" + appoStr
         Else
             NowStr += appoStr
         End If
 
-        appoStr = Now.Hour.ToString
+        appoStr = dteNow.Hour.ToString
         If appoStr.Length < 2 Then
             NowStr += "0" + appoStr
         Else
             NowStr += appoStr
         End If
 
-        appoStr = Now.Minute.ToString
+        appoStr = dteNow.Minute.ToString
         If appoStr.Length < 2 Then
             NowStr += "0" + appoStr
         Else
             NowStr += appoStr
         End If
 
-        appoStr = Now.Second.ToString
+        appoStr = dteNow.Second.ToString
         If appoStr.Length < 2 Then
             NowStr += "0" + appoStr
         Else
@@ -189,8 +190,8 @@ Public Class MainForm
     ''' <summary>
     ''' Builds the XML as text and passes every value through SecurityElement.Escape, so quotes and
     ''' ampersands cannot break an attribute. LoadXml parses the text before Save, so malformed text
-    ''' throws and the existing file is left untouched. The exception is swallowed. The file is
-    ''' written relative to the current directory.
+    ''' throws and the existing file is left untouched. The exception is shown in a message box. The
+    ''' file is written relative to the current directory.
     ''' </summary>
     Private Sub SaveInfoCfgLans()
         Dim appoXML As String = ""
@@ -284,7 +285,7 @@ Public Class MainForm
             xmlDoc.LoadXml(appoXML)
             xmlDoc.Save("LansCfg.xml")
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Attention", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -491,9 +492,10 @@ Public Class MainForm
                                                             New CallBackFunct(AddressOf ResultCallback))
 
             tmpDev.thDownloadThread = New Thread(AddressOf downloadThreadState.myStartThread)
-            tmpDev.thDownloadThread.Start()
             tmpDev.intDownloadStatus = EnumDownloadStatus.STARTED
             UpdateDeviceFromID(tmpDev)
+            ' Started only once Devices holds STARTED and the thread, so ResultCallback finds both.
+            tmpDev.thDownloadThread.Start()
         End If
     End Sub
 
@@ -536,9 +538,9 @@ Public Class MainForm
     End Sub
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-        Dim dteNow As DateTime
-        Dim tmpFont As New Font(DataGridView1.Font, FontStyle.Bold Or FontStyle.Italic)
-        Dim otherFont As New Font(DataGridView1.Font, FontStyle.Regular)
+        Dim dteNow As DateTime = Now
+        Static tmpFont As New Font(DataGridView1.Font, FontStyle.Bold Or FontStyle.Italic)
+        Static otherFont As New Font(DataGridView1.Font, FontStyle.Regular)
 
         ' Grid rows and Devices share indexes. UpdateDataGridFromDevices builds the rows in
         ' Devices order, and reordering either one breaks this lookup.
@@ -614,8 +616,8 @@ Public Class MainForm
     ''' </summary>
     Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
         Dim idx As Integer = 0
-        Dim TmpFont As New Font(DataGridView1.Font, FontStyle.Bold Or FontStyle.Italic)
-        Dim otherFont As New Font(DataGridView1.Font, FontStyle.Regular)
+        Static TmpFont As New Font(DataGridView1.Font, FontStyle.Bold Or FontStyle.Italic)
+        Static otherFont As New Font(DataGridView1.Font, FontStyle.Regular)
 
         If Not Devices Is Nothing Then
             For Each tmpDev As Device In Devices
@@ -718,8 +720,8 @@ Public Class MainForm
 
 
         ' tmpResult stays at its default unless the message box was shown. Details therefore opens
-        ' when the user confirmed or when no monitor window was open.
-        If tmpResult = DialogResult.OK Or Not blnLocMonit Then
+        ' when the user confirmed or when the box was not shown.
+        If tmpResult <> DialogResult.Cancel Then
             tmpResult = Details.ShowDialog
 
             If tmpResult = DialogResult.OK Then

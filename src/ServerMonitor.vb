@@ -98,9 +98,8 @@ Public Class ServerMonitor
                 For k = 0 To lstFile.Length - 1
                     ' Only files named "rtslv…" whose three characters ending four before the end
                     ' equal the language code plus the separator code are read. A name shorter
-                    ' than seven characters throws here, and the Catch below ends the whole
-                    ' refresh.
-                    If lstFile(k).Substring(0, 5) = "rtslv" And lstFile(k).Substring(lstFile(k).Length - 7, 3) = GetLanguage(strLocLanguage) & GetDecSeparator(strLocSeparator) Then
+                    ' than seven characters is skipped.
+                    If lstFile(k).Length >= 7 AndAlso lstFile(k).Substring(0, 5) = "rtslv" AndAlso lstFile(k).Substring(lstFile(k).Length - 7, 3) = GetLanguage(strLocLanguage) & GetDecSeparator(strLocSeparator) Then
                         FtpConnection1.DownloadFile(strTmpFileName, lstFile(k))
                         'Legge il file dal disco su Lines
                         If System.IO.File.Exists(strTmpFileName) Then

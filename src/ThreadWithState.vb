@@ -133,8 +133,8 @@ Public Class ThreadWithState
                                 ' Only names starting with "slv" whose last 7 characters equal
                                 ' strLanAndSep & ".csv" match, so strLanAndSep must be 3
                                 ' characters long to match anything. Names shorter than 7
-                                ' characters make Substring throw.
-                                If (lstCurrentFile(i).Substring(lstCurrentFile(i).Length - 7, 7) = strLanAndSep & ".csv") And (lstCurrentFile(i).Substring(0, 3) = "slv") Then
+                                ' characters are skipped.
+                                If lstCurrentFile(i).Length >= 7 AndAlso (lstCurrentFile(i).Substring(lstCurrentFile(i).Length - 7, 7) = strLanAndSep & ".csv") AndAlso (lstCurrentFile(i).Substring(0, 3) = "slv") Then
                                     For x = 0 To 0
                                         If DownloadFile(False, lstCurrentFile(i)) = False Then
                                             blnResult = False

@@ -75,11 +75,21 @@ Public Class DetailsTests
                        WriteConfig(folder, Server("GW1", "LAN-Gateway"))
                        Dim form = StartMain()
                        form.btnStartStop.PerformClick()
+                       Dim opened As Boolean = False
+                       Dim waiting As Boolean = True ' the watch stays armed when Details does not open
+                       WhenShown(Of Form)(Sub(box) Press(box, "Cancel"))
+                       InDetails(form, Sub(d)
+                                           If Not waiting Then Return
+                                           opened = True
+                                           d.btnCancel.PerformClick()
+                                       End Sub)
+                       waiting = False
+                       Assert.False(opened)
+                       Assert.True(form.Timer1.Enabled)
+
                        form.btnMonitor.PerformClick()
                        ClickCell(LanList.DataGridView1, 2, 0)
                        WaitFor(Function() Common.Devices(0).Monitor <> IntPtr.Zero)
-                       Dim opened As Boolean = False
-
                        WhenShown(Of Form)(Sub(box) Press(box, "Cancel"))
                        InDetails(form, Sub(d) opened = True)
                        Assert.False(opened)

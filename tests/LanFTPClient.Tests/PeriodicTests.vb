@@ -55,6 +55,7 @@ Public Class PeriodicTests
                        Dim form = StartMain()
                        form.btnStartStop.PerformClick()
                        WaitFor(Function() CStr(Cell(1, form.Col11Status)) = "Reading error ...")
+                       Assert.Equal(TimeSpan.FromHours(24), Common.tmsInterval)
                        Minutes(form, 20)
                        ClickCell(form.DataGridView1, form.Col1En.Index, 0)
                        device.Holds("exp00ukc.csv", LOG)

@@ -44,14 +44,14 @@ Public Class ReadingTests
     Public Sub SingleReading_Server2010_ReadsOnlyItsSlvFiles()
         RunProgram(Sub(folder)
                        WriteConfig(folder, Server("S10", "Lan Server 2010", language:="Deutsch", separator:="Comma"))
-                       device.Holds("slv001dec.csv", Csv(LOG), "slv002dec.csv", Csv(LOG2), "slv003ukc.csv", Csv(LOG), "exp00dec.csv", Csv(LOG))
+                       device.Holds("a.csv", Csv(LOG), "slv001dec.csv", Csv(LOG), "slv002dec.csv", Csv(LOG2), "slv003ukc.csv", Csv(LOG), "exp00dec.csv", Csv(LOG))
                        Dim form = StartMain()
                        SingleReading(form, 0)
 
                        Assert.Equal("OK", Cell(0, form.Col11Status))
                        Assert.Equal(LOG, Local(folder, "S10", "slv001dec.csv"))
                        Assert.Equal(LOG2, Local(folder, "S10", "slv002dec.csv"))
-                       Assert.Equal({"exp00dec.csv", "slv003ukc.csv"}, Directory.GetFiles(device.Files).Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
+                       Assert.Equal({"a.csv", "exp00dec.csv", "slv003ukc.csv"}, Directory.GetFiles(device.Files).Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
                    End Sub)
     End Sub
 
