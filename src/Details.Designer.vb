@@ -36,7 +36,7 @@ Partial Class Details
         Me.Label9 = New System.Windows.Forms.Label
         Me.Label8 = New System.Windows.Forms.Label
         Me.txtID = New System.Windows.Forms.TextBox
-        Me.txtP = New System.Windows.Forms.TextBox
+        Me.txtIP = New System.Windows.Forms.TextBox
         Me.txtDescription = New System.Windows.Forms.TextBox
         Me.txtUser = New System.Windows.Forms.TextBox
         Me.txtPW = New System.Windows.Forms.TextBox
@@ -170,12 +170,12 @@ Partial Class Details
         Me.txtID.Size = New System.Drawing.Size(200, 20)
         Me.txtID.TabIndex = 0
         '
-        'txtP
+        'txtIP
         '
-        Me.txtP.Location = New System.Drawing.Point(118, 26)
-        Me.txtP.Name = "txtP"
-        Me.txtP.Size = New System.Drawing.Size(200, 20)
-        Me.txtP.TabIndex = 1
+        Me.txtIP.Location = New System.Drawing.Point(118, 26)
+        Me.txtIP.Name = "txtIP"
+        Me.txtIP.Size = New System.Drawing.Size(200, 20)
+        Me.txtIP.TabIndex = 1
         '
         'txtDescription
         '
@@ -294,7 +294,7 @@ Partial Class Details
         Me.Controls.Add(Me.txtPW)
         Me.Controls.Add(Me.txtUser)
         Me.Controls.Add(Me.txtDescription)
-        Me.Controls.Add(Me.txtP)
+        Me.Controls.Add(Me.txtIP)
         Me.Controls.Add(Me.txtID)
         Me.Controls.Add(Me.pnlLanDec)
         Me.Controls.Add(Me.Label7)
@@ -327,7 +327,7 @@ Partial Class Details
     Friend WithEvents Label9 As System.Windows.Forms.Label
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents txtID As System.Windows.Forms.TextBox
-    Friend WithEvents txtP As System.Windows.Forms.TextBox
+    Friend WithEvents txtIP As System.Windows.Forms.TextBox
     Friend WithEvents txtDescription As System.Windows.Forms.TextBox
     Friend WithEvents txtUser As System.Windows.Forms.TextBox
     Friend WithEvents txtPW As System.Windows.Forms.TextBox

@@ -15,7 +15,7 @@ Public Class Details
         blnNewConnection = True
         txtID.Text = ""
         txtDescription.Text = ""
-        txtP.Text = ""
+        txtIP.Text = ""
         txtPW.Text = ""
         txtUser.Text = ""
 
@@ -34,7 +34,7 @@ Public Class Details
             .strDescription = txtDescription.Text
             .strID = txtID.Text
             .strInterval = cmbInterval.Text
-            .strIP = txtP.Text
+            .strIP = txtIP.Text
             .strLanguage = cmbLanguage.Text
             .strPW = txtPW.Text
             .strSeparator = cmbDecSep.Text
@@ -66,7 +66,7 @@ Public Class Details
     Private Sub ChangeControlValue()
         txtID.Text = Common.Devices(DeviceIndex).strID
         txtDescription.Text = Common.Devices(DeviceIndex).strDescription
-        txtP.Text = Common.Devices(DeviceIndex).strIP
+        txtIP.Text = Common.Devices(DeviceIndex).strIP
         txtPW.Text = Common.Devices(DeviceIndex).strPW
         txtUser.Text = Common.Devices(DeviceIndex).strUser
 
@@ -168,7 +168,7 @@ Public Class Details
     ''' Any edit disables navigation and New, so the pending change can only be saved, cancelled or
     ''' deleted.
     ''' </summary>
-    Private Sub ObjectText_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPW.TextChanged, txtP.TextChanged, txtID.TextChanged, txtDescription.TextChanged, txtUser.TextChanged, cmbDecSep.SelectedIndexChanged, cmbInterval.SelectedIndexChanged, cmbLanguage.SelectedIndexChanged
+    Private Sub ObjectText_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtPW.TextChanged, txtIP.TextChanged, txtID.TextChanged, txtDescription.TextChanged, txtUser.TextChanged, cmbDecSep.SelectedIndexChanged, cmbInterval.SelectedIndexChanged, cmbLanguage.SelectedIndexChanged
         btnDown.Enabled = False
         btnUp.Enabled = False
         btnNew.Enabled = False

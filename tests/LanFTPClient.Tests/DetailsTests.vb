@@ -6,7 +6,7 @@ Public Class DetailsTests
 
     Private Shared Sub Fill(ByVal d As Details, ByVal id As String, ByVal type As String, ByVal interval As String, ByVal language As String, ByVal separator As String)
         d.txtID.Text = id
-        d.txtP.Text = "127.0.0.1"
+        d.txtIP.Text = "127.0.0.1"
         d.txtDescription.Text = id & " desc"
         d.cmbType.Text = type
         d.txtUser.Text = "lan"
