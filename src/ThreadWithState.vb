@@ -17,11 +17,9 @@ Public Class ThreadWithState
     Dim FTPConnection1 As New HCFtpLib.Net.Ftp.FTPConnection
 
     Private Function DownloadFile(ByVal blnIsOldType As Boolean, ByVal strFileName As String) As Boolean
-        Dim exTmp As Exception
         Dim strFileNamePath As String = ""
         Dim strFileDownload() As String = {""}
         Dim strToWrite() As String = {""}
-        Dim intCon As Integer = 0
 
         Try
             'Mi collego al server
@@ -55,7 +53,7 @@ Public Class ThreadWithState
                     ' Rollover at 60000 lines: 59,990 existing lines plus 20 downloaded gives
                     ' 60,010, so the old file is copied under a timestamped name and overwritten
                     ' with the new download, first line included.
-                    If lstFile.Length + strFileDownload.Length > 60000 Then
+                    If lstFile.Length + strFileDownload.Length > MainForm.MAX_REC_FOR_FILE Then
                         'Non entro più in un unico file
                         IO.File.Copy(strFileNamePath, strPath & "\" & MainForm.putNowToString() & "_" & strFileName)
                         Array.Copy(strFileDownload, strToWrite, strFileDownload.Length - 1)
@@ -83,7 +81,6 @@ Public Class ThreadWithState
                 End If
             End If
         Catch ex As Exception
-            exTmp = ex
             ' Closing here makes the next call reconnect, since the connect step runs only while
             ' IsConnected is False.
             If FTPConnection1.IsConnected = True Then FTPConnection1.Close()
