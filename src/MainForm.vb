@@ -306,7 +306,7 @@ Public Class MainForm
                 If myXmlReader.Name = "Path" Then
                     txtLocalDirectory.Text = myXmlReader.Value
                     ' An empty saved path falls back to the application's startup folder.
-                    If txtLocalDirectory.Text = "" Then txtLocalDirectory.Text = System.Windows.Forms.Application.StartupPath.ToString
+                    If txtLocalDirectory.Text = "" Then txtLocalDirectory.Text = System.Windows.Forms.Application.StartupPath
                 End If
 
                 Do While True
@@ -375,7 +375,7 @@ Public Class MainForm
             xmlDoc.LoadXml(appoXML)
             xmlDoc.Save("LansCfg.xml")
             DataGridView1.RowCount = 0
-            txtLocalDirectory.Text = System.Windows.Forms.Application.StartupPath.ToString
+            txtLocalDirectory.Text = System.Windows.Forms.Application.StartupPath
         End Try
 
         ' Reading and monitor buttons are enabled only when at least one device is configured.
@@ -430,7 +430,6 @@ Public Class MainForm
 
     Private Sub upLoadGridReadings()
         Dim tmpFont As New Font(DataGridView1.Font, FontStyle.Bold Or FontStyle.Italic)
-        Dim otherFont As New Font(DataGridView1.Font, FontStyle.Regular)
 
         btnFileDownload.Enabled = False
 
@@ -540,7 +539,6 @@ Public Class MainForm
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         Dim dteNow As DateTime = Now
         Static tmpFont As New Font(DataGridView1.Font, FontStyle.Bold Or FontStyle.Italic)
-        Static otherFont As New Font(DataGridView1.Font, FontStyle.Regular)
 
         ' Grid rows and Devices share indexes. UpdateDataGridFromDevices builds the rows in
         ' Devices order, and reordering either one breaks this lookup.
@@ -624,10 +622,9 @@ Public Class MainForm
                 idx = 0
 
                 For Each tmpFoundRow As DataGridViewRow In DataGridView1.Rows
-                    ' Cells(1) is Col2ID, because Col1En is added first in the column AddRange. If
-                    ' no row matches, idx ends equal to Rows.Count, and the idx < Rows.Count
+                    ' If no row matches, idx ends equal to Rows.Count, and the idx < Rows.Count
                     ' checks below skip the grid update.
-                    If tmpFoundRow.Cells(1).Value.ToString = tmpDev.strID Then
+                    If tmpFoundRow.Cells(Col2ID.Name).Value.ToString = tmpDev.strID Then
                         Exit For
                     End If
                     idx += 1
